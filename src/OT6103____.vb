@@ -357,7 +357,7 @@ Module ModOT6103_Main
             ' Removing the folder, "\<strName>_" and ".csv" must leave only the date digits. Any
             ' other text in a matching name makes CInt throw, which ends the loop and leaves the
             ' remaining files in place.
-            itemp = CInt(Replace(Replace(Replace(ListItem, strPath, ""), "\" & strfile & "_", ""), ".csv", ""))
+            itemp = CInt(Replace(Replace(Replace(ListItem, strPath, ""), IO.Path.DirectorySeparatorChar & strfile & "_", ""), ".csv", ""))
             If itemp < strsyoribi Then
                 '削除処理 
                 System.IO.File.Delete(ListItem)
