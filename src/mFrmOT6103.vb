@@ -315,8 +315,8 @@ Public Class mFrmOT6103
                 End If
             End If
 
-            Me.Close()
             gobjCommDB.psbログ出力("自動実行終了しました。")
+            Me.Close()
         End If
     End Sub
     'ファンクションキーのパネル切替
