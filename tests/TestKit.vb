@@ -103,11 +103,24 @@ Friend Module TestKit
         Return frmMain
     End Function
 
-    ''' <summary>Presses a key of the F-key panel as the keyboard does (13 to 24 are the Shift keys).</summary>
-    Friend Sub SubKey(ByVal frmMain As mFrmOT6103, ByVal intKey As Integer)
-        frmMain.CntFP.cntFkey_Down_Chk(intKey)
+    ''' <summary>Presses a key on a form as the keyboard does: its KeyDown handler gets the key.</summary>
+    Friend Sub SubKey(ByVal frmMain As Form, ByVal keyCode As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmMain, {New KeyEventArgs(keyCode)})
         Application.DoEvents()
     End Sub
+
+    ''' <summary>Presses a key on a dialog as the keyboard does (its command key, then its dialog key).</summary>
+    Friend Sub SubPress(ByVal frm As Form, ByVal keyData As Keys)
+        Dim flgAll = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        If Not CBool(GetType(Control).GetMethod("ProcessCmdKey", flgAll).Invoke(frm, {New Message(), keyData})) Then
+            GetType(Control).GetMethod("ProcessDialogKey", flgAll).Invoke(frm, {keyData})
+        End If
+    End Sub
+
+    ''' <summary>A control of a form by name.</summary>
+    Friend Function FncControl(Of T As Control)(ByVal frm As Control, ByVal strName As String) As T
+        Return CType(frm.Controls.Find(strName, True)(0), T)
+    End Function
 
     Private Sub SubForm_Close()
         For Each frmOpen In Application.OpenForms.Cast(Of Form)().ToList()
