@@ -399,19 +399,27 @@ Namespace DataDynamics.ActiveReports
             End Get
         End Property
 
-        ''' <summary>Prints every page on printer strPrinterName, the machine's default printer when empty.</summary>
+        ''' <summary>
+        ''' Prints every page on printer strPrinterName, the machine's default printer when empty. The paper
+        ''' stays portrait: a landscape page is turned a quarter left onto it, as a driver would (Mono's CUPS
+        ''' printing turns every page after the first once more when the job is set to landscape). A page
+        ''' larger than the paper is shrunk to fit.
+        ''' </summary>
         Public Sub Print(ByVal strPrinterName As String)
             Dim intP As Integer = 0
             Using pd As New System.Drawing.Printing.PrintDocument
                 If strPrinterName <> "" Then pd.PrinterSettings.PrinterName = strPrinterName
                 pd.DocumentName = "ActiveReports Document"
-                If mlstPage.Count > 0 Then pd.DefaultPageSettings.Landscape = mlstPage(0).msngWidth > mlstPage(0).msngHeight
+                pd.DefaultPageSettings.Landscape = False
                 AddHandler pd.PrintPage,
                     Sub(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
                         Dim pg As Page = mlstPage(intP)
-                        ' The page unit is 1/100 inch, from the paper's corner once the hard margin is undone.
                         Using bmp As Bitmap = pg.fncRender(200)
-                            e.Graphics.DrawImage(bmp, New RectangleF(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY, pg.msngWidth * 100, pg.msngHeight * 100))
+                            If bmp.Width > bmp.Height Then bmp.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                            ' The page unit is 1/100 inch, from the paper's corner once the hard margin is undone.
+                            Dim sngW As Single = bmp.Width / 2.0F, sngH As Single = bmp.Height / 2.0F
+                            Dim sngScale As Single = Math.Min(1.0F, Math.Min(e.PageBounds.Width / sngW, e.PageBounds.Height / sngH))
+                            e.Graphics.DrawImage(bmp, New RectangleF(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY, sngW * sngScale, sngH * sngScale))
                         End Using
                         intP += 1
                         e.HasMorePages = intP < mlstPage.Count

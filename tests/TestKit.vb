@@ -109,6 +109,15 @@ Friend Module TestKit
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Presses Shift+F(intKey) as a user does with the mouse: Shift shows the Shift set, then a click on the key.</summary>
+    Friend Sub SubKey_Shift(ByVal frm As Form, ByVal intKey As Integer)
+        SubKey(frm, Keys.ShiftKey)
+        Dim pnlFP As Control = frm.Controls.Find("CntFP", False)(0)
+        FncControl(Of Button)(pnlFP, "btnF" & intKey).PerformClick()
+        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {New KeyEventArgs(Keys.ShiftKey)})
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>Presses a key on a dialog as the keyboard does (its command key, then its dialog key).</summary>
     Friend Sub SubPress(ByVal frm As Form, ByVal keyData As Keys)
         Dim flgAll = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
