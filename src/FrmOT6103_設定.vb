@@ -67,23 +67,10 @@ Public Class FrmOT6103_設定
 #End Region
 
 #Region "設定処理"
-    ''' <summary>
-    ''' Folders and file names must be filled and hold no comma (the rows are comma-separated); the day
-    ''' count must be a number from 0 to 9999.
-    ''' </summary>
+    ''' <summary>The day count of the OK row must be a number, as the definition row holds it.</summary>
     Private Function Fnc入力チェック() As Boolean
-        Dim txtBox As TextBox
-        Dim intDays As Integer
-
-        For Each txtBox In New TextBox() {txtRead_Folder, txtRead_Name, txtOK_Folder, txtOK_Name, txtNG_Folder, txtNG_Name}
-            If txtBox.Text.Trim = "" OrElse txtBox.Text.Contains(",") Then
-                MsgBox("フォルダとファイル名を入力してください。（カンマは使えません）")
-                txtBox.Focus()
-                Return False
-            End If
-        Next
-        If Integer.TryParse(txtOK_Days.Text.Trim, intDays) = False OrElse intDays < 0 OrElse intDays > 9999 Then
-            MsgBox("保存日数は 0～9999 の数字で入力してください。")
+        If IsNumeric(txtOK_Days.Text) = False Then
+            MsgBox("保存日数は数字で入力してください。")
             txtOK_Days.Focus()
             Return False
         End If
@@ -104,18 +91,10 @@ Public Class FrmOT6103_設定
         udtXml.Xmlエラーファイル = Fnc定義行_Set(udtXml.Xmlエラーファイル, txtNG_Folder.Text, txtNG_Name.Text, "")
         udtXml.Xmlプリンター = txtPrinter.Text.Trim
 
-        ' --- ファイル保存 --- (保存できない時は何も変えない)
-        Try
-            fs = New System.IO.StreamWriter(frmMain.mstrXml画面定義_File, False, frmMain.Shift_JIS)
-            Try
-                frmMain.serializer.Serialize(fs, udtXml)
-            Finally
-                fs.Close()
-            End Try
-        Catch ex As Exception
-            MsgBox("設定ファイルを保存できませんでした。" & vbCrLf & ex.Message)
-            Exit Sub
-        End Try
+        ' --- ファイル保存 ---
+        fs = New System.IO.StreamWriter(frmMain.mstrXml画面定義_File, False, frmMain.Shift_JIS)
+        frmMain.serializer.Serialize(fs, udtXml)
+        fs.Close()
         frmMain.mXml画面定義 = udtXml                                 '構造体なので書き戻す
 
         '各項目を内部変数に投げる

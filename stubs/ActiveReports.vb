@@ -326,7 +326,7 @@ Namespace DataDynamics.ActiveReports
         Public intSummary As Integer
     End Class
 
-    ''' <summary>A drawn page: its Bitmap (100 dpi) and the texts drawn on it, in drawing order.</summary>
+    ''' <summary>A drawn page: its Bitmap (100 dpi, drawn when first asked for) and the texts drawn on it, in drawing order.</summary>
     Public Class Page
         Friend ReadOnly mlstItem As New List(Of PageItem)
         Friend ReadOnly msngWidth As Single, msngHeight As Single
@@ -340,6 +340,7 @@ Namespace DataDynamics.ActiveReports
 
         Public ReadOnly Property Bitmap() As Bitmap
             Get
+                If mbmp Is Nothing Then mbmp = fncRender(100)
                 Return mbmp
             End Get
         End Property
@@ -356,7 +357,6 @@ Namespace DataDynamics.ActiveReports
                 If itm.intSummary = 2 Then itm.strText = CStr(intCount)
                 If itm.intKind = 1 AndAlso itm.strText <> "" Then mlstText.Add(itm.strText)
             Next
-            mbmp = fncRender(100)
         End Sub
 
         ''' <summary>Draws the page on a new white bitmap of sngDpi dots per inch.</summary>

@@ -10,11 +10,14 @@ Friend Module TestKit
 #Region "UI thread"
     Private mthrUI As Threading.Thread
     Private ReadOnly mqueWork As New Concurrent.BlockingCollection(Of Action)
+    Private mexcUI As Exception
 
     ''' <summary>Runs the body on the one UI thread and rethrows what it threw.</summary>
     Friend Sub RunUI(ByVal body As Action)
         If mthrUI Is Nothing Then
             mthrUI = New Threading.Thread(Sub()
+                                              ' What a form's event throws fails the test instead of opening the exception dialog.
+                                              AddHandler Application.ThreadException, Sub(sender, e) mexcUI = e.Exception
                                               For Each work In mqueWork.GetConsumingEnumerable()
                                                   work()
                                               Next
@@ -37,6 +40,8 @@ Friend Module TestKit
                          End Try
                      End Sub)
         evtDone.Wait()
+        If errBody Is Nothing Then errBody = mexcUI
+        mexcUI = Nothing
         If errBody IsNot Nothing Then Throw New Exception(errBody.Message, errBody)
     End Sub
 #End Region
