@@ -32,52 +32,60 @@ Namespace clsMaster
         End Function
     End Module
 
+    ''' <summary>A master of the company whose codes the program indexes: table mstrTable.</summary>
+    Public MustInherit Class mclsMaster_Index
+        Public mcnnMate As System.Data.OracleClient.OracleConnection
+        Public mobjcommDB As clsCommDB.mclsCommDB
+        Public mintKAISYA As Integer
+        Private ReadOnly mstrTable As String
+
+        Protected Sub New(ByVal strTable As String)
+            mstrTable = strTable
+        End Sub
+
+        ''' <summary>Adds the codes of the company's master rows to dtbIndex.</summary>
+        Public Function fncSQL_DataTable_Index_Get(ByVal dtbIndex As DataTable) As Boolean
+            Return FncIndex_Get(mobjcommDB, mstrTable, mintKAISYA, dtbIndex)
+        End Function
+    End Class
+
 End Namespace
 
 Namespace clsTENPO
     ''' <summary>Store master (table TENPO).</summary>
     Public Class mclsTENPO
-        Public mcnnMate As System.Data.OracleClient.OracleConnection
-        Public mobjcommDB As clsCommDB.mclsCommDB
-        Public mintKAISYA As Integer
+        Inherits clsMaster.mclsMaster_Index
 
-        ''' <summary>Adds the codes of the company's stores to dtbIndex.</summary>
-        Public Function fncSQL_DataTable_Index_Get(ByVal dtbIndex As DataTable) As Boolean
-            Return clsMaster.FncIndex_Get(mobjcommDB, "TENPO", mintKAISYA, dtbIndex)
-        End Function
+        Public Sub New()
+            MyBase.New("TENPO")
+        End Sub
     End Class
 End Namespace
 
 Namespace clsSIIRE
     ''' <summary>Supplier master (table SIIRE).</summary>
     Public Class mclsSIIRE
-        Public mcnnMate As System.Data.OracleClient.OracleConnection
-        Public mobjcommDB As clsCommDB.mclsCommDB
-        Public mintKAISYA As Integer
+        Inherits clsMaster.mclsMaster_Index
 
-        ''' <summary>Adds the codes of the company's suppliers to dtbIndex.</summary>
-        Public Function fncSQL_DataTable_Index_Get(ByVal dtbIndex As DataTable) As Boolean
-            Return clsMaster.FncIndex_Get(mobjcommDB, "SIIRE", mintKAISYA, dtbIndex)
-        End Function
+        Public Sub New()
+            MyBase.New("SIIRE")
+        End Sub
     End Class
 End Namespace
 
 Namespace clsTANTO
     ''' <summary>Person master (table TANTO).</summary>
     Public Class mclsTANTO
-        Public mcnnMate As System.Data.OracleClient.OracleConnection
-        Public mobjcommDB As clsCommDB.mclsCommDB
-        Public mintKAISYA As Integer
+        Inherits clsMaster.mclsMaster_Index
         Public mlngCD As Long
         Public mstrTANTO_Name As String
         Public mintLevel As Integer
         ''' <summary>0 when the person has no password.</summary>
         Public mintPassWord As Integer
 
-        ''' <summary>Adds the codes of the company's persons to dtbIndex.</summary>
-        Public Function fncSQL_DataTable_Index_Get(ByVal dtbIndex As DataTable) As Boolean
-            Return clsMaster.FncIndex_Get(mobjcommDB, "TANTO", mintKAISYA, dtbIndex)
-        End Function
+        Public Sub New()
+            MyBase.New("TANTO")
+        End Sub
 
         ''' <summary>True when person mlngCD of company mintKAISYA exists; fills name, level and password.</summary>
         Public Function fncTANTO_Check() As Boolean

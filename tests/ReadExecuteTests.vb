@@ -96,7 +96,7 @@ Public Class ReadExecuteTests
 
                   Assert.False(File.Exists(gstrReadFile))
                   Assert.False(File.GetAttributes(Kit("READ_FILE", "a.txt")).HasFlag(FileAttributes.ReadOnly))
-                  Dim strIni = File.ReadAllText(Path.Combine(Application.StartupPath, "INI", "初期設定.xml"), Encoding.GetEncoding("Shift_JIS"))
+                  Dim strIni = FncIni_Read("初期設定.xml")
                   Assert.Contains("<Xml担当者>1</Xml担当者>", strIni)
                   Assert.Contains("<XmlCSV_WRITE_PATHLast>" & Kit("CSV", "last") & "</XmlCSV_WRITE_PATHLast>", strIni)
               End Sub)
@@ -127,9 +127,7 @@ Public Class ReadExecuteTests
         RunUI(Sub()
                   SubKit_Lay()
                   ' 行番号 without the NULL flag, 伝票番号 with it (as shipped).
-                  Dim strDef = Path.Combine(Application.StartupPath, "INI", "OT6103_入荷CSV取込.xml")
-                  Dim encSJIS = Encoding.GetEncoding("Shift_JIS")
-                  File.WriteAllText(strDef, File.ReadAllText(strDef, encSJIS).Replace("行番号,0001,005,00000,001,0000,0003,0001,", "行番号,0001,005,00000,001,0000,0003,0000,"), encSJIS)
+                  SubIni_Replace("OT6103_入荷CSV取込.xml", "行番号,0001,005,00000,001,0000,0003,0001,", "行番号,0001,005,00000,001,0000,0003,0000,")
                   SubRead_Write("a.txt", "1,1001,20261215,100,,4900000000016,5", "1,1001,20261215,,1,4900000000016,5")
                   Dim frmMain = FncForm_Start()
                   SubKey(frmMain, Keys.F10)

@@ -6,7 +6,6 @@ Public Class SettingsTests
         RunUI(Sub()
                   SubKit_Lay()
                   Dim frmMain = FncForm_Start()
-                  Dim strDef = Path.Combine(Application.StartupPath, "INI", "OT6103_入荷CSV取込.xml")
                   Dim strNew = Kit("NEW_READ")
                   Dim subSet = Sub(strFolder As String, keyCode As Keys)
                                    SubAnswer(Of FrmOT6103_設定)(Sub(frm)
@@ -18,7 +17,7 @@ Public Class SettingsTests
                                End Sub
 
                   subSet(strNew, Keys.F12)
-                  Dim strSaved = File.ReadAllText(strDef, Encoding.GetEncoding("Shift_JIS"))
+                  Dim strSaved = FncIni_Read("OT6103_入荷CSV取込.xml")
                   Assert.Equal(strNew & "\NYUUKA_File.CSV", frmMain.txtRead_File.Text)
                   Assert.Equal(strNew & "\NYUUKA_File.CSV", gstrReadFile)
                   Assert.Equal(strNew & "PRN", gstrPrinterNm)
@@ -28,7 +27,7 @@ Public Class SettingsTests
                   subSet("/elsewhere", Keys.F1)
                   Assert.Equal(strNew & "\NYUUKA_File.CSV", frmMain.txtRead_File.Text)
                   Assert.Equal(strNew & "PRN", gstrPrinterNm)
-                  Assert.Equal(strSaved, File.ReadAllText(strDef, Encoding.GetEncoding("Shift_JIS")))
+                  Assert.Equal(strSaved, FncIni_Read("OT6103_入荷CSV取込.xml"))
               End Sub)
     End Sub
 

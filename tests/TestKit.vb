@@ -70,6 +70,16 @@ Friend Module TestKit
         Next
     End Sub
 
+    ''' <summary>The text of a settings file (Shift_JIS) in INI/ beside the running program.</summary>
+    Friend Function FncIni_Read(ByVal strName As String) As String
+        Return File.ReadAllText(Path.Combine(Application.StartupPath, "INI", strName), Encoding.GetEncoding("Shift_JIS"))
+    End Function
+
+    ''' <summary>Replaces a text in a settings file in INI/ beside the running program.</summary>
+    Friend Sub SubIni_Replace(ByVal strName As String, ByVal strOld As String, ByVal strNew As String)
+        File.WriteAllText(Path.Combine(Application.StartupPath, "INI", strName), FncIni_Read(strName).Replace(strOld, strNew), Encoding.GetEncoding("Shift_JIS"))
+    End Sub
+
     ''' <summary>A file of the kit root, e.g. Kit("READ_FILE", "a.txt").</summary>
     Friend Function Kit(ParamArray strParts() As String) As String
         Return Path.Combine({mstrRoot}.Concat(strParts).ToArray())
