@@ -127,8 +127,7 @@ Friend Module TestKit
     ''' <summary>Presses Shift+F(intKey) as a user does with the mouse: Shift shows the Shift set, then a click on the key.</summary>
     Friend Sub SubKey_Shift(ByVal frm As Form, ByVal intKey As Integer)
         SubKey(frm, Keys.ShiftKey)
-        Dim pnlFP As Control = frm.Controls.Find("CntFP", False)(0)
-        FncControl(Of Button)(pnlFP, "btnF" & intKey).PerformClick()
+        FncControl(Of Button)(FncControl(Of Control)(frm, "CntFP"), "btnF" & intKey).PerformClick()
         GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {New KeyEventArgs(Keys.ShiftKey)})
         Application.DoEvents()
     End Sub
@@ -182,13 +181,13 @@ Friend Module TestKit
                        End Function)
     End Sub
 
-    ''' <summary>Answers the next save dialog with strFile, or cancels it when strFile is Nothing.</summary>
+    ''' <summary>Answers the next save dialog with strFile.</summary>
     Friend Sub SubAnswer_Save(ByVal strFile As String)
         SubAnswer_Form(Function(frm)
                            If Not frm.GetType().FullName.EndsWith("DialogForm") Then Return False
                            Dim cboName = frm.Controls.OfType(Of ComboBox)().First(Function(cbo) cbo.DropDownStyle = ComboBoxStyle.DropDown AndAlso cbo.GetType() Is GetType(ComboBox))
-                           If strFile IsNot Nothing Then cboName.Text = strFile
-                           frm.Controls.OfType(Of Button)().First(Function(btn) btn.Text = If(strFile Is Nothing, "Cancel", "Save")).PerformClick()
+                           cboName.Text = strFile
+                           frm.Controls.OfType(Of Button)().First(Function(btn) btn.Text = "Save").PerformClick()
                            Return True
                        End Function)
     End Sub
