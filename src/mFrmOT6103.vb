@@ -1352,7 +1352,7 @@ exitException:
 
     Private Function FncMaster_check(ByVal strdata As String, ByVal intMaster As Integer, ByVal intI As Integer) As Boolean
 
-        Dim intTenpo As Integer
+        Static intTenpo As Integer
 
         FncMaster_check = True
         ' Master lookups run only when the Check flag is 1, and only for column 1 (store), 2

@@ -114,11 +114,14 @@ Public Class ReadExecuteTests
                                 "1,1009,20261215,100,1,4900000000016,5",
                                 "1,1001,20261301,100,1,4900000000016,5",
                                 "1,1001,20261215,100,1,4900000000099,5",
-                                正常A1)
+                                正常A1,
+                                "2,1002,20261214,900,1,4900000000054,3",
+                                "3,2001,20261215,901,1,4900000000054,1")
                   Dim frmMain = FncForm_Start()
                   SubKey(frmMain, Keys.F10)
 
-                  Assert.Equal({"X:全体", "U:店舗", "N:仕入先", "Z:数量", "B:伝票番号", "M:仕入先", "M:入荷日付", "M:商品", "O:"}, FncResults())
+                  ' Product 4900000000054 is store 2's alone: it passes on a store-2 line only.
+                  Assert.Equal({"X:全体", "U:店舗", "N:仕入先", "Z:数量", "B:伝票番号", "M:仕入先", "M:入荷日付", "M:商品", "O:", "O:", "M:商品"}, FncResults())
               End Sub)
     End Sub
 
