@@ -79,7 +79,7 @@ Public Class FrmOT6103_設定
 
     ''' <summary>
     ''' Writes the entries into the running form's definition, saves it as subXML_NoFile does, reloads the
-    ''' items, rebuilds the three file paths as FrmOT6103_Shown does and resets the running form.
+    ''' items, rebuilds the three file paths and resets the running form.
     ''' </summary>
     Private Sub sub設定実行()
         Dim frmMain As mFrmOT6103 = My.Forms.mFrmOT6103
@@ -99,9 +99,7 @@ Public Class FrmOT6103_設定
 
         '各項目を内部変数に投げる
         frmMain.subXml_to_項目Data()
-        gstrReadFile = gudt項目Data(51).strDummy & "\" & gudt項目Data(51).strName & ".CSV"
-        gstrOKFile = gudt項目Data(52).strDummy & "\" & gudt項目Data(52).strName & "_" & Format(Now, "yyyyMMdd") & ".csv"
-        gstrNGFile = gudt項目Data(53).strDummy & "\" & gudt項目Data(53).strName & ".csv"
+        frmMain.subFile_Path_Set()
         frmMain.sub画面初期化()
 
         Me.Close()

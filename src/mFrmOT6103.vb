@@ -170,12 +170,7 @@ Public Class mFrmOT6103
         subXml_画面定義_Read()                            'XMLファイル読み込み
 
         gHeaderTitle = gudt項目Data(1).strName
-        ' Each path is built from the first field (folder) and the second field (file stem) of
-        ' definition rows 51 to 53. The OK file name adds today's yyyyMMdd, so each day gets its
-        ' own OK file.
-        gstrReadFile = gudt項目Data(51).strDummy & "\" & gudt項目Data(51).strName & ".CSV"
-        gstrOKFile = gudt項目Data(52).strDummy & "\" & gudt項目Data(52).strName & "_" & Format(Now, "yyyyMMdd") & ".csv"
-        gstrNGFile = gudt項目Data(53).strDummy & "\" & gudt項目Data(53).strName & ".csv"
+        subFile_Path_Set()
 
         ' --- フォームヘッダー初期化 ---
         CntHP.mcntHP_Init()                                                     '初期処理
@@ -1625,6 +1620,16 @@ exitException:
 #End Region
 
 #Region "Xml⇒変数格納 "
+    ''' <summary>Sets gstrReadFile, gstrOKFile and gstrNGFile from definition rows 51 to 53.</summary>
+    Friend Sub subFile_Path_Set()
+        ' Each path is built from the first field (folder) and the second field (file stem) of
+        ' definition rows 51 to 53. The OK file name adds today's yyyyMMdd, so each day gets its
+        ' own OK file.
+        gstrReadFile = gudt項目Data(51).strDummy & "\" & gudt項目Data(51).strName & ".CSV"
+        gstrOKFile = gudt項目Data(52).strDummy & "\" & gudt項目Data(52).strName & "_" & Format(Now, "yyyyMMdd") & ".csv"
+        gstrNGFile = gudt項目Data(53).strDummy & "\" & gudt項目Data(53).strName & ".csv"
+    End Sub
+
     Public Sub subXml_to_項目Data()
         Dim strData() As String
 
