@@ -168,6 +168,7 @@ Public Class mFrmOT6103
         ' Command() is read just above because subXml_to_項目Data parses mstrCommand to set
         ' gblnAutoRun. It must stay before this call.
         subXml_画面定義_Read()                            'XMLファイル読み込み
+        If Me.IsDisposed Then Exit Sub                    '定義が読めずに閉じた場合
 
         gHeaderTitle = gudt項目Data(1).strName
         subFile_Path_Set()
@@ -285,9 +286,9 @@ Public Class mFrmOT6103
         mblnChk_Cancel = False
         subTANTO_Get(False)                      '担当者入力
         CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")                          '担当者No
-        ' The form does not continue until a person code above 0 is entered.
+        ' The form does not continue until a person code above 0 is picked.
         Do While CLng(CntHP.mcntHP_NAME(8)) <= 0
-            subTANTO_Get(False)                      '担当者入力
+            subHome_Key_Down(0)                      '担当者入力
         Loop
         CntHP.mcntHP_Disp()
 
@@ -310,6 +311,8 @@ Public Class mFrmOT6103
                 End If
             End If
 
+            ' A run that did not reach the post-processing releases the read as F1 does.
+            SubRead_File_Roolback()
             gobjCommDB.psbログ出力("自動実行終了しました。")
             Me.Close()
         End If
@@ -604,6 +607,7 @@ Public Class mFrmOT6103
                         Else
                             MsgBox("パスワードが違います。担当者入力できません")
                             mblnERR_On = True
+                            CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")    '確定済みの担当者に戻す
                             ' A wrong password reopens the picker, which calls back into this
                             ' method.
                             subHome_Key_Down(0)
@@ -858,7 +862,7 @@ exitException:
 
     ''' <summary>
     ''' Writes every merged line to the OK or error file according to its result, then deletes the
-    ''' merged file and all source files.
+    ''' merged file and all source files. When a line can't be written, the source files stay.
     ''' </summary>
     Private Function FncCSV後処理() As Boolean
 
@@ -869,6 +873,7 @@ exitException:
         Dim dtrData As DataRow
         Dim fs As StreamReader
         Dim info As FileInfo
+        Dim blnRet As Boolean = True
         CntFP.mcntFPstrMsg = "ＣＳＶファイル後処理中です。"
         CntFP.cntsubFP_Disp(5)
 
@@ -921,7 +926,7 @@ exitException:
                     gobjCommDB.mstrCSV_Write_File_Name = gstrNGFile
 
                 End If
-                gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strDate)
+                If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strDate) = False Then blnRet = False
             End If
 
 
@@ -939,10 +944,17 @@ exitException:
         ' above before this loop.
         For intI = 0 To gintFileCo - 1
             info = New FileInfo(gstrFileName(intI))
-            info.Delete()
+            If blnRet = True Then info.Delete()
         Next
         CntFP.mcntFPstrMsg = "処理はすべて終了しました。"
         CntFP.cntsubFP_Disp(5)
+        If blnRet = False Then
+            If gblnAutoRun = False Then
+                MsgBox("正常・エラーファイルに書込めませんでした。")
+            Else
+                gobjCommDB.psbログ出力ERR_LOG(gstrPGMID, "正常・エラーファイルに書込めませんでした。")
+            End If
+        End If
 
         ' F12 is disabled so the same data cannot be inserted twice.
         Fkey(12) = False
@@ -1072,6 +1084,12 @@ exitException:
             End If
         End If
 
+        ' A read that fails releases the OK file, the merged file and the read-only marks, so the
+        ' next read starts from the source files again.
+        If blnRet = False Then
+            If gblnOK_File_Lock Then Fs_OK.Close() : gblnOK_File_Lock = False
+            SubRead_File_Roolback()
+        End If
         Return blnRet
     End Function
 #End Region
@@ -1241,7 +1259,7 @@ exitException:
 
         Else
 
-            ' The checks run in a fixed order. The zero and size checks call CLng on numeric
+            ' The checks run in a fixed order. The zero and size checks convert numeric
             ' columns, which is only done after the numeric check has passed. The first failing
             ' check decides the error code.
             If FncNumeric_check(strData, intNumeric) = True Then                  '数字チェック
@@ -1307,7 +1325,7 @@ exitException:
     Private Function FncZero_check(ByVal strData As String, ByVal intZero As Integer, ByVal intNumeric As Integer) As Boolean
         FncZero_check = True
         If intNumeric = 1 AndAlso intZero = 1 Then
-            If CLng(strData) = 0 Then
+            If Math.Round(CDbl(strData)) = 0 Then
                 FncZero_check = False
             End If
         End If
@@ -1336,7 +1354,7 @@ exitException:
             ' gives 99, 6 gives 999999 and 13 gives 9999999999999. Only the upper bound is tested.
             charMaxValue = CLng(Math.Pow(10, intByte) - 1)
 
-            If CLng(strData) > charMaxValue Then
+            If Math.Round(CDbl(strData)) > charMaxValue Then
                 FncByte_check = False
             Else
 
@@ -1405,8 +1423,9 @@ exitException:
         intI = 0
 
 
-        '指定したパスに存在するテキストファイルを取得
-        Dim fiList() As String = Directory.GetFiles(gudt項目Data(51).strDummy, "*.txt")
+        '指定したパスに存在するテキストファイルを取得（フォルダーが無ければ対象なし）
+        Dim fiList() As String = {}
+        If Directory.Exists(gudt項目Data(51).strDummy) Then fiList = Directory.GetFiles(gudt項目Data(51).strDummy, "*.txt")
 
         '検索フォルダに存在するテキストファイルをALL検索
         Dim fiEntry As String
@@ -1449,7 +1468,8 @@ exitException:
                         ' reuse the same property.
                         gobjCommDB.mstrCSV_Write_File_Name = gstrReadFile
 
-                        FncCSV_Write(strDate)
+                        ' A line that can't be written stops the merge as an unreadable file does.
+                        If FncCSV_Write(strDate) = False Then fs.Close() : Throw New IOException(gstrReadFile)
 
 
                         If intI Mod 100 = 0 Then
@@ -1475,8 +1495,9 @@ exitException:
 
 
                     End If
-                    ' On the first unreadable file the merge stops, and the read-only marks set so
-                    ' far are cleared.
+                    ' On the first unreadable file the merge stops, the lines merged so far are
+                    ' deleted, and the read-only marks set so far are cleared.
+                    File.Delete(gstrReadFile)
                     SubRead_File_Roolback()
                     FncFile_Marge = False
                     Exit For
@@ -2038,7 +2059,7 @@ exitException:
         Dim blnSyori As Boolean
         Dim strSort As String
         blnRet = True
-        strSort = " SDATE , TENPO , DENP , GYO "
+        strSort = " SDATE , TENPO , SIIRE , DENP , GYO "
 
 
         CntFP.mcntFPstrMsg = "データを更新中です。"
@@ -2100,6 +2121,7 @@ exitException:
                 End With
                 If CInt(dtrData("SEQ")) = 1 Then
                     blnSyori = FncSITZ_Syori(dtrData, decKOSU)
+                    If blnSyori = False Then blnRet = False
 
                     intYoyaku = 0
                     decKOSU = 0
@@ -2132,7 +2154,7 @@ exitException:
         lblSYOHN_Co.Text = Format(gintSYOHN_Co, "#,##0")                          '商品行数
         lblSYOHN_Co.Refresh()
         gobjCommDB.psbログ出力("仕入明細を " & Format(gintSYOHN_Co, "#0") & " 追加しました。")
-        CntFP.mcntFPstrMsg = "データを更新終了しました。"
+        CntFP.mcntFPstrMsg = If(blnRet, "データを更新終了しました。", "更新処理に失敗しました。")
         CntFP.cntsubFP_Disp(5)
         Return blnRet
 

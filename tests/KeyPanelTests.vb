@@ -25,39 +25,65 @@ Public Class KeyPanelTests
               End Sub)
     End Sub
 
+    ''' <summary>Answers the next person picker with the person strCD, or closes it with Esc when strCD is Nothing.</summary>
+    Private Shared Sub SubPick(ByVal strCD As String)
+        SubAnswer(Of frmMASTER_GET.mfrmMASTER_GET)(Sub(frm)
+                                                      If strCD IsNot Nothing Then FncControl(Of ListView)(frm, "lvwMaster").Items.Cast(Of ListViewItem)().Single(Function(itm) itm.Text = strCD).Selected = True
+                                                      SubPress(frm, If(strCD Is Nothing, Keys.Escape, Keys.Enter))
+                                                  End Sub)
+    End Sub
+
+    ''' <summary>Answers the next password dialog with strPassWord.</summary>
+    Private Shared Sub SubPassWord(ByVal strPassWord As String)
+        SubAnswer(Of cls共通.mFrmPassWord)(Sub(frm)
+                                             FncControl(Of TextBox)(frm, "txtPassWord").Text = strPassWord
+                                             SubPress(frm, Keys.Enter)
+                                         End Sub)
+    End Sub
+
     <Fact>
     Public Sub Person_IsPickedAndAPasswordIsAskedWhenThePersonHasOne()
         RunUI(Sub()
                   SubKit_Lay()
                   Dim frmMain = FncForm_Start()
-                  Dim subPick = Sub(strCD As String)
-                                    SubAnswer(Of frmMASTER_GET.mfrmMASTER_GET)(Sub(frm)
-                                                                                  Dim lvwMaster = FncControl(Of ListView)(frm, "lvwMaster")
-                                                                                  lvwMaster.Items.Cast(Of ListViewItem)().Single(Function(itm) itm.Text = strCD).Selected = True
-                                                                                  SubPress(frm, Keys.Enter)
-                                                                              End Sub)
-                                End Sub
-                  Dim subPassWord = Sub(strPassWord As String)
-                                        SubAnswer(Of cls共通.mFrmPassWord)(Sub(frm)
-                                                                             FncControl(Of TextBox)(frm, "txtPassWord").Text = strPassWord
-                                                                             SubPress(frm, Keys.Enter)
-                                                                         End Sub)
-                                    End Sub
 
-                  subPick("3")
+                  SubPick("3")
                   SubKey_Shift(frmMain, 1)
                   Assert.Equal({"00003", "佐藤 次郎"}, {frmMain.CntHP.mcntHP_NAME(8), frmMain.CntHP.mcntHP_NAME(9)})
 
+                  ' A wrong password, then the picker closed: the person stays the last confirmed one.
                   Dim strMsg As String = Nothing
-                  subPick("2")
-                  subPassWord("1111")
+                  SubPick("2")
+                  SubPassWord("1111")
                   SubAnswer_Msg(Sub(s) strMsg = s)
-                  subPick("2")
-                  subPassWord("1234")
+                  SubPick(Nothing)
+                  SubKey_Shift(frmMain, 1)
+                  Assert.Equal("パスワードが違います。担当者入力できません", strMsg)
+                  Assert.Equal({"00003", "佐藤 次郎"}, {frmMain.CntHP.mcntHP_NAME(8), frmMain.CntHP.mcntHP_NAME(9)})
+
+                  strMsg = Nothing
+                  SubPick("2")
+                  SubPassWord("1111")
+                  SubAnswer_Msg(Sub(s) strMsg = s)
+                  SubPick("2")
+                  SubPassWord("1234")
                   SubKey_Shift(frmMain, 1)
                   Assert.Equal("パスワードが違います。担当者入力できません", strMsg)
                   Assert.Equal({"00002", "鈴木 花子"}, {frmMain.CntHP.mcntHP_NAME(8), frmMain.CntHP.mcntHP_NAME(9)})
                   Assert.Equal(2L, glngIni担当者)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Person_IsAskedAtStartWhenTheSavedOneIs0()
+        RunUI(Sub()
+                  SubKit_Lay()
+                  SubIni_Replace("初期設定.xml", "<Xml担当者>1</Xml担当者>", "<Xml担当者>0</Xml担当者>")
+                  SubPick(Nothing)
+                  SubPick("3")
+                  Dim frmMain = FncForm_Start()
+
+                  Assert.Equal({"00003", "佐藤 次郎"}, {frmMain.CntHP.mcntHP_NAME(8), frmMain.CntHP.mcntHP_NAME(9)})
               End Sub)
     End Sub
 

@@ -14,27 +14,29 @@ Public Class ReadExecuteTests
     Public Sub ReadThenExecute_InsertsVouchersAndWritesOKAndErrorFiles()
         RunUI(Sub()
                   SubKit_Lay()
-                  SubRead_Write("a.txt", 正常A1, "9,1001,20261215,100,3,4900000000016,1")
+                  ' Supplier 1002 uses voucher number 100 on the same day and store as supplier 1001.
+                  SubRead_Write("a.txt", 正常A1, "1,1002,20261215,100,1,4900000000030,4", "9,1001,20261215,100,3,4900000000016,1")
                   SubRead_Write("b.txt", 正常A2, 正常B1)
                   Dim frmMain = FncForm_Start()
 
                   SubKey(frmMain, Keys.F10)
-                  Assert.Equal("4", frmMain.lblRead_Co.Text)
-                  Assert.Equal("3", frmMain.lblOK_Co.Text)
+                  Assert.Equal("5", frmMain.lblRead_Co.Text)
+                  Assert.Equal("4", frmMain.lblOK_Co.Text)
                   Assert.Equal("1", frmMain.lblNG_Co.Text)
                   Assert.True({5, 6, 7, 8, 12}.All(Function(intKey) frmMain.CntFP.mcntFPintF_FUNC(intKey)))
                   Assert.False(frmMain.CntFP.mcntFPintF_FUNC(10))
 
                   SubKey(frmMain, Keys.F12)
                   Dim strT = FncDB_Rows("SITZ_T")
-                  Assert.Equal(2, strT.Length)
-                  Assert.StartsWith("1,20261215,1,1,1001,20261215,100,7.5,2,1,1,OT6103,", strT.First(Function(s) s.Contains(",100,")))
+                  Assert.Equal(3, strT.Length)
+                  Assert.StartsWith("1,20261215,1,1,1001,20261215,100,7.5,2,1,1,OT6103,", strT.First(Function(s) s.Contains(",1001,20261215,100,")))
+                  Assert.StartsWith("1,20261215,1,1,1002,20261215,100,4,1,1,1,OT6103,", strT.First(Function(s) s.Contains(",1002,20261215,100,")))
                   Assert.StartsWith("1,20261215,2,1,1002,20261215,200,3,1,1,1,OT6103,", strT.First(Function(s) s.Contains(",200,")))
                   Dim strM = FncDB_Rows("SITZ_M")
-                  Assert.Equal(3, strM.Length)
+                  Assert.Equal(4, strM.Length)
                   Assert.Contains(strM, Function(s) s.StartsWith("1,20261215,1,1,1001,20261215,100,2,4900000000023,2.5,"))
                   Dim strOK = File.ReadAllLines(gstrOKFile)
-                  Assert.Equal(3, strOK.Length)
+                  Assert.Equal(4, strOK.Length)
                   Assert.All(strOK, Sub(s) Assert.Matches("^正常更新,\d{8},\d{1,6},\d", s))
                   Assert.Equal({"エラー,店舗,M,9,1001,20261215,100,3,4900000000016,1"}, File.ReadAllLines(gstrNGFile))
                   Assert.False(File.Exists(gstrReadFile))
@@ -59,6 +61,12 @@ Public Class ReadExecuteTests
         Dim strLog = File.ReadAllText(Directory.GetFiles(Kit("LOG")).First(Function(s) Path.GetFileName(s).StartsWith("LOG_")))
         Assert.Contains("自動実行開始しました。", strLog)
         Assert.Contains("自動実行終了しました。", strLog)
+
+        ' A run with no OK line inserts nothing and leaves the read folder as it found it.
+        SubRead_Write("b.txt", "9,1001,20261215,100,1,4900000000016,1")
+        Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(strApp, "OT6103.exe") & """ 1") With {.UseShellExecute = False}).WaitForExit()
+        Assert.Equal({Kit("READ_FILE", "b.txt")}, Directory.GetFiles(Kit("READ_FILE")))
+        Assert.False(File.GetAttributes(Kit("READ_FILE", "b.txt")).HasFlag(FileAttributes.ReadOnly))
     End Sub
 
     <Fact>
@@ -164,16 +172,76 @@ Public Class ReadExecuteTests
                   SubRead_Write("a.txt", 正常A1)
                   SubRead_Write("b.txt", 正常B1)
                   Dim strMsg As String = Nothing
-                  Using fsLock = File.Open(Kit("READ_FILE", "b.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
-                      Dim frmMain = FncForm_Start()
+                  Dim frmMain = FncForm_Start()
+                  ' The file that the merge takes second is in use, so the first is merged before the stop.
+                  Dim strFiles = Directory.GetFiles(Kit("READ_FILE"), "*.txt")
+                  Using fsLock = File.Open(strFiles(1), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
                       SubAnswer_Msg(Sub(s) strMsg = s)
                       SubKey(frmMain, Keys.F10)
 
                       Assert.Equal("読込ファイルは使用中です。", strMsg)
-                      Assert.False(File.GetAttributes(Kit("READ_FILE", "a.txt")).HasFlag(FileAttributes.ReadOnly))
+                      Assert.False(File.GetAttributes(strFiles(0)).HasFlag(FileAttributes.ReadOnly))
                       Assert.True(frmMain.CntFP.mcntFPintF_FUNC(10))
                       Assert.False(frmMain.CntFP.mcntFPintF_FUNC(12))
+                      Assert.False(File.Exists(gstrReadFile))
                   End Using
+                  SubKey(frmMain, Keys.F10)
+                  Assert.Equal("2", frmMain.lblRead_Co.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Read_ReportsAMissingFolderAndReleasesTheReadWhenTheErrorFileIsInUse()
+        RunUI(Sub()
+                  SubKit_Lay()
+                  Directory.Delete(Kit("READ_FILE"))
+                  Dim frmMain = FncForm_Start()
+                  Dim strMsg As String = Nothing
+                  SubAnswer_Msg(Sub(s) strMsg = s)
+                  SubKey(frmMain, Keys.F10)
+                  Assert.Equal("処理対象はありませんでした。", strMsg)
+
+                  Directory.CreateDirectory(Kit("READ_FILE"))
+                  SubRead_Write("a.txt", 正常A1)
+                  File.WriteAllText(gstrNGFile, "")
+                  Using fsLock = File.Open(gstrNGFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                      SubAnswer_Msg(Sub(s) strMsg = s)
+                      SubKey(frmMain, Keys.F10)
+                      Assert.Equal("エラーファイルは使用中です。", strMsg)
+                  End Using
+                  Assert.False(File.Exists(gstrReadFile))
+                  SubKey(frmMain, Keys.F10)
+                  Assert.Equal("1", frmMain.lblOK_Co.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Execute_KeepsTheSourcesWhenAnInsertOrAResultFileFails()
+        RunUI(Sub()
+                  ' B1's voucher already stands in the database: its insert is refused.
+                  SubKit_Lay()
+                  File.AppendAllText(Path.Combine(Application.StartupPath, "DB", "SITZ_T.csv"), "1,20261215,2,1,1002,20261215,200,3,1,1,1,OT6103,20261215,120000" & vbCrLf, Encoding.Default)
+                  SubRead_Write("a.txt", 正常A1, 正常B1)
+                  Dim frmMain = FncForm_Start()
+                  SubKey(frmMain, Keys.F10)
+                  SubKey(frmMain, Keys.F12)
+                  Assert.Equal("更新処理に失敗しました。", frmMain.CntFP.mcntFPstrMsg)
+                  Assert.False(File.Exists(gstrOKFile))
+                  Assert.True(File.Exists(Kit("READ_FILE", "a.txt")))
+                  SubKey(frmMain, Keys.F1)
+
+                  ' The error folder is missing: the error line can't be written.
+                  SubKit_Lay()
+                  Directory.Delete(Kit("READ_NG_FILE"))
+                  SubRead_Write("a.txt", 正常A1, "9,1001,20261215,100,3,4900000000016,1")
+                  frmMain = FncForm_Start()
+                  SubKey(frmMain, Keys.F10)
+                  Dim strMsg As String = Nothing
+                  SubAnswer_Msg(Sub(s) strMsg = s)
+                  SubKey(frmMain, Keys.F12)
+                  Assert.Equal("正常・エラーファイルに書込めませんでした。", strMsg)
+                  Assert.Equal({Kit("READ_FILE", "a.txt")}, Directory.GetFiles(Kit("READ_FILE")))
+                  Assert.False(File.GetAttributes(Kit("READ_FILE", "a.txt")).HasFlag(FileAttributes.ReadOnly))
               End Sub)
     End Sub
 

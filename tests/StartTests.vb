@@ -29,4 +29,18 @@ Public Class StartTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Start_EndsWithAMessageWhenTheDefinitionIsDamaged()
+        RunUI(Sub()
+                  SubKit_Lay()
+                  File.WriteAllText(Path.Combine(Application.StartupPath, "INI", "OT6103_入荷CSV取込.xml"), "<XmlData><Xml名称>")
+                  Dim strMsg As String = Nothing
+                  SubAnswer_Msg(Sub(s) strMsg = s)
+                  Dim frmMain = FncForm_Start()
+
+                  Assert.Equal("画面定義ファイル(XML)が読めません。処理を終了します。", strMsg)
+                  Assert.True(frmMain.IsDisposed)
+              End Sub)
+    End Sub
+
 End Class
