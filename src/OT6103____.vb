@@ -353,6 +353,7 @@ Module ModOT6103_Main
         strsyoribi = CInt(Format(Now.AddDays(gudt項目Data(52).intFlag * -1), "yyyyMMdd"))
 
 
+        If System.IO.Directory.Exists(strPath) = False Then Exit Sub        'フォルダーが無ければ削除対象なし
         For Each ListItem In System.IO.Directory.GetFiles(strPath, strfile & "_*.csv")
             ' Removing the folder, "\<strName>_" and ".csv" must leave only the date digits. Any
             ' other text in a matching name makes CInt throw, which ends the loop and leaves the

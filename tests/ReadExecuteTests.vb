@@ -191,10 +191,11 @@ Public Class ReadExecuteTests
     End Sub
 
     <Fact>
-    Public Sub Read_ReportsAMissingFolderAndReleasesTheReadWhenTheErrorFileIsInUse()
+    Public Sub Read_ReportsMissingFoldersAndReleasesTheReadWhenTheErrorFileIsInUse()
         RunUI(Sub()
                   SubKit_Lay()
                   Directory.Delete(Kit("READ_FILE"))
+                  Directory.Delete(Kit("READ_OK_FILE"))
                   Dim frmMain = FncForm_Start()
                   Dim strMsg As String = Nothing
                   SubAnswer_Msg(Sub(s) strMsg = s)
