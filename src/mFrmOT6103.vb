@@ -1496,8 +1496,12 @@ exitException:
 
                     End If
                     ' On the first unreadable file the merge stops, the lines merged so far are
-                    ' deleted, and the read-only marks set so far are cleared.
-                    File.Delete(gstrReadFile)
+                    ' deleted (a merged file that another program holds stays), and the read-only
+                    ' marks set so far are cleared.
+                    Try
+                        File.Delete(gstrReadFile)
+                    Catch exDelete As IOException
+                    End Try
                     SubRead_File_Roolback()
                     FncFile_Marge = False
                     Exit For
