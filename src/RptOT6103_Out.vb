@@ -19,7 +19,7 @@ Public Class RptOT6103_Out
 
     Private Row_M As DataRow
 
-    Private Sub RptMT2802_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub RptOT6103_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
 
         ' With setting 1, the per-page number and its label are hidden and the total-page box runs
         ' over the whole report.
@@ -61,7 +61,7 @@ Public Class RptOT6103_Out
 
     End Sub
 
-    Private Sub RptMT2802_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptOT6103_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         Dim strERR As String
 
@@ -119,7 +119,7 @@ Public Class RptOT6103_Out
         eArgs.EOF = False
 
         gcntFP.mcntFPintPbar(1) = mintI
-        gcntFP.cntsubFP_Disp(C_印字)
+        gcntFP.cntsubFP_Disp(6)
 
     End Sub
 
