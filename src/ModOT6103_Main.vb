@@ -5,7 +5,7 @@ Imports System.IO
 ''' master-data objects, the rows checked from the CSV, and the helpers below.
 ''' </summary>
 Module ModOT6103_Main
-#Region "OT6103 支払予定印刷  (Module_Main) (PRO5用)"
+#Region "OT6103 入荷CSV取込  (Module_Main) (PRO5用)"
 
     '使用構造体定義
 #Region "構造体(Command項目)"
