@@ -54,10 +54,10 @@ Public Class FrmOT6103_設定
 
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
         Select Case e
-            Case 1
+            Case C_終了
                 'キャンセル
                 Me.Close()
-            Case 12
+            Case C_実行
                 '実行
                 If Fnc入力チェック() = True Then
                     sub設定実行()

@@ -364,18 +364,18 @@ Public Class mFrmOT6103
         ' Codes 13, 17 and 21 are Shift+F1, Shift+F5 and Shift+F9 (12 + key number), as labelled
         ' "F1 ", "F5 " and "F9 ".
         Select Case e
-            Case 1
+            Case C_終了
                 '終了
                 SubRead_File_Roolback()
                 ' Rolling back first releases the lock, deletes the merged file and clears the
                 ' read-only marks, so the sources can be picked up again on the next run.
                 Close()
 
-            Case 3
+            Case C_中止
                 '中止
                 sub画面初期化()
 
-            Case 5
+            Case C_表示
                 'エラー表示
                 Dim FrmPrint As mFrmRptPrint
                 FrmPrint = New mFrmRptPrint
@@ -385,7 +385,7 @@ Public Class mFrmOT6103
                 FrmPrint.ShowDialog()
                 FrmPrint = Nothing
 
-            Case 6
+            Case C_印字
                 'エラー印字
                 Dim FrmPrint As mFrmRptPrint
                 FrmPrint = New mFrmRptPrint
@@ -400,7 +400,7 @@ Public Class mFrmOT6103
 
                 CntFP.cntsubFP_Disp(5)
 
-            Case 7   'エラーＰＤＦ
+            Case C_ＰＤＦ   'エラーＰＤＦ
 
 
                 Dim FrmPrint As mFrmRptPrint
@@ -419,12 +419,12 @@ Public Class mFrmOT6103
                 End If
 
 
-            Case 8
+            Case C_ＣＳＶ
                 'エラーＣＳＶ
                 subＣＳＶ書出処理()
 
 
-            Case 10
+            Case C_読込
                 If FncCSV読込処理() = False Then
                     sub画面初期化()
                 Else
@@ -461,16 +461,16 @@ Public Class mFrmOT6103
                 End If
 
 
-            Case 12
+            Case C_実行
                 If Fnc実行処理() = True Then
                     FncCSV後処理()
                 End If
 
-            Case 13
+            Case C_担当
                 mblnChk_Cancel = True
                 '担当者処理
                 subHome_Key_Down(0)
-            Case 17
+            Case C_設定
                 Dim FrmOT6103_SET As New FrmOT6103_設定
 
                 FrmOT6103_SET.ShowDialog()
