@@ -115,19 +115,19 @@ Module ModOT6103_Main
     'ノーマル色
     Public gcolFフリー As Color = System.Drawing.Color.Black
     ''' <summary>
-    ''' Each colour component is passed through Byte, so it must lie in 0 to 255.
+    ''' Each colour component must lie in 0 to 255.
     ''' </summary>
-    Public gcolF新規 As Color = System.Drawing.Color.FromArgb(CType(CType(40, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(40, Byte), Integer))
-    Public gcolF変更 As Color = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(130, Byte), Integer), CType(CType(0, Byte), Integer))
-    Public gcolF削除 As Color = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(130, Byte), Integer))
-    Public gcolF印字 As Color = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer))
+    Public gcolF新規 As Color = System.Drawing.Color.FromArgb(40, 255, 40)
+    Public gcolF変更 As Color = System.Drawing.Color.FromArgb(255, 130, 0)
+    Public gcolF削除 As Color = System.Drawing.Color.FromArgb(255, 0, 130)
+    Public gcolF印字 As Color = System.Drawing.Color.FromArgb(0, 130, 255)
 
     'フィールドの色
-    Public gcolBフリー As Color = System.Drawing.Color.FromArgb(CType(CType(235, Byte), Integer), CType(CType(235, Byte), Integer), CType(CType(235, Byte), Integer))
-    Public gcolB新規 As Color = System.Drawing.Color.FromArgb(CType(CType(190, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(190, Byte), Integer))
-    Public gcolB変更 As Color = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(190, Byte), Integer))
-    Public gcolB削除 As Color = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(190, Byte), Integer), CType(CType(255, Byte), Integer))
-    Public gcolB印字 As Color = System.Drawing.Color.FromArgb(CType(CType(190, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+    Public gcolBフリー As Color = System.Drawing.Color.FromArgb(235, 235, 235)
+    Public gcolB新規 As Color = System.Drawing.Color.FromArgb(190, 255, 190)
+    Public gcolB変更 As Color = System.Drawing.Color.FromArgb(255, 255, 190)
+    Public gcolB削除 As Color = System.Drawing.Color.FromArgb(255, 190, 255)
+    Public gcolB印字 As Color = System.Drawing.Color.FromArgb(190, 255, 255)
 
     'コマンド
     Public gstrフリー処理 As String = ""

@@ -602,7 +602,7 @@ Public Class mFrmOT6103
                         subTANTO_OK(lngTanto)
                     Else
                         gobjPassWord.ShowDialog()
-                        If (gobjTanto.mintPassWord) = gobjPassWord.mintPassWord Then
+                        If gobjTanto.mintPassWord = gobjPassWord.mintPassWord Then
                             subTANTO_OK(lngTanto)
                         Else
                             MsgBox("パスワードが違います。担当者入力できません")
