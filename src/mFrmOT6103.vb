@@ -661,7 +661,6 @@ Public Class mFrmOT6103
 
     '＜ファイルＣＳＶ書出し＞
     Private Sub subＣＳＶ書出処理()                                         'F8:CSV
-        Dim strFIleName As String
         Dim intRet As Integer
 
         If gobjCommDB.FncGET_MSG(26, 26) Then                   'ロジックチェックのＣＳＶ画面を2回で抜けてタイトル反映してない。
@@ -685,7 +684,6 @@ Public Class mFrmOT6103
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        strFIleName = gobjCommDB.mstrCSV_Write_File_Name
         intRet = gobjCommDB.mintCSV_Write_Status
 
         If intRet = 0 Then                                          'OKの場合
@@ -869,7 +867,6 @@ exitException:
         Dim strDate As String
         Dim intI As Integer
         Dim strARRY(0) As Object
-        Dim strWrite As String = ""
         Dim dtrData As DataRow
         Dim fs As StreamReader
         Dim info As FileInfo
@@ -1101,7 +1098,6 @@ exitException:
         Dim strDate As String
         Dim fs As StreamReader
         Dim intI As Integer
-        Dim sstrSplit() As String
         Dim blnRet As Boolean
         blnRet = True
 
@@ -1127,7 +1123,6 @@ exitException:
 
         While fs.Peek() <> -1
             strDate = fs.ReadLine()
-            sstrSplit = Split(strDate, ",")                             'カンマで分割する。
             intI = intI + 1                                                                             'データー番号
 
             If FncCSV_Data_処理(strDate) = False Then
@@ -2011,7 +2006,6 @@ exitException:
 #End Region
 #Region "PDF 処理"
     Private Function subPDFFile_Out() As Integer                                        'F7:PDF
-        Dim strFIleName As String
         Dim intRet As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"          'ダイヤログのタイトル
@@ -2023,7 +2017,6 @@ exitException:
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"                'フィルター
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"                                'ファイルチェック
         gobjCommDB.pfcCSV_Write_Main()
-        strFIleName = gobjCommDB.mstrCSV_Write_File_Name
         intRet = gobjCommDB.mintCSV_Write_Status
 
         If intRet = 0 Then                                          'OKの場合
