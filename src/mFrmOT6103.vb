@@ -864,7 +864,7 @@ exitException:
     ''' </summary>
     Private Function FncCSV後処理() As Boolean
 
-        Dim strDate As String
+        Dim strData As String
         Dim intI As Integer
         Dim strARRY(0) As Object
         Dim dtrData As DataRow
@@ -901,7 +901,7 @@ exitException:
 
         While fs.Peek() <> -1
             intI = intI + 1
-            strDate = fs.ReadLine()
+            strData = fs.ReadLine()
 
             ' Lines are counted in the same order as in FncCSV_Data_処理, so line n here matches
             ' LINE n in gdtbDATA even after sorting.
@@ -915,15 +915,15 @@ exitException:
                     ' An OK line is written as "正常更新,date,time," followed by the original line. An
                     ' error line is written as "エラー,column name,error code," followed by the
                     ' original line.
-                    strDate = "正常更新," & CInt(dtrData("UPDATE")) & "," & CInt(dtrData("UPTIME")) & "," & strDate
+                    strData = "正常更新," & CInt(dtrData("UPDATE")) & "," & CInt(dtrData("UPTIME")) & "," & strData
                     gobjCommDB.mstrCSV_Write_File_Name = gstrOKFile
 
                 Else
-                    strDate = "エラー," & dtrData("ERRNAME") & "," & dtrData("ERR") & "," & strDate
+                    strData = "エラー," & dtrData("ERRNAME") & "," & dtrData("ERR") & "," & strData
                     gobjCommDB.mstrCSV_Write_File_Name = gstrNGFile
 
                 End If
-                If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strDate) = False Then blnRet = False
+                If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) = False Then blnRet = False
             End If
 
 
@@ -981,7 +981,7 @@ exitException:
                     ' ファイルが開けるかどうか
                     Fs_READ = File.Open(gstrReadFile, FileMode.Open, FileAccess.ReadWrite)
                     Fs_READ.Close()
-                    Dim strDate As String
+                    Dim strData As String
                     Dim intI As Integer
                     Dim fs As StreamReader
 
@@ -990,7 +990,7 @@ exitException:
                     intI = 0
                     While fs.Peek() <> -1
                         intI = intI + 1
-                        strDate = fs.ReadLine()
+                        strData = fs.ReadLine()
                     End While
                     fs.Close()
 
@@ -1095,7 +1095,7 @@ exitException:
 
     Private Function FncCSV読込処理_Go() As Boolean
 
-        Dim strDate As String
+        Dim strData As String
         Dim fs As StreamReader
         Dim intI As Integer
         Dim blnRet As Boolean
@@ -1122,10 +1122,10 @@ exitException:
         CntFP.cntsubFP_Disp(6)
 
         While fs.Peek() <> -1
-            strDate = fs.ReadLine()
+            strData = fs.ReadLine()
             intI = intI + 1                                                                             'データー番号
 
-            If FncCSV_Data_処理(strDate) = False Then
+            If FncCSV_Data_処理(strData) = False Then
                 gintNG_Co = gintNG_Co + 1
             Else
                 gintOK_Co = gintOK_Co + 1
@@ -1391,7 +1391,7 @@ exitException:
     Private Function FncFile_Marge() As Boolean
         Dim strDirectory As String
 
-        Dim strDate As String
+        Dim strData As String
         Dim fs As StreamReader
         Dim fs1 As FileStream
         Dim intI As Integer
@@ -1456,7 +1456,7 @@ exitException:
                     fs = New StreamReader(gstrFileName(intFileNo), System.Text.Encoding.Default)                   'CSV読込
                     While fs.Peek() <> -1
 
-                        strDate = fs.ReadLine()
+                        strData = fs.ReadLine()
                         intI = intI + 1
 
                         ' The target is set before every write, because the OK and error outputs
@@ -1464,7 +1464,7 @@ exitException:
                         gobjCommDB.mstrCSV_Write_File_Name = gstrReadFile
 
                         ' A line that can't be written stops the merge as an unreadable file does.
-                        If FncCSV_Write(strDate) = False Then fs.Close() : Throw New IOException(gstrReadFile)
+                        If FncCSV_Write(strData) = False Then fs.Close() : Throw New IOException(gstrReadFile)
 
 
                         If intI Mod 100 = 0 Then
