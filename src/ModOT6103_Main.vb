@@ -342,7 +342,7 @@ Module ModOT6103_Main
         Dim itemp As Integer
         Dim strfile As String
         Dim strPath As String
-        Dim strsyoribi As Integer
+        Dim intsyoribi As Integer
 
         Dim ListItem As String
 
@@ -350,7 +350,7 @@ Module ModOT6103_Main
         strfile = gudt項目Data(52).strName
         ' The cutoff is a yyyyMMdd integer, so plain integer order matches calendar order. The
         ' time of day plays no part.
-        strsyoribi = CInt(Format(Now.AddDays(gudt項目Data(52).intFlag * -1), "yyyyMMdd"))
+        intsyoribi = CInt(Format(Now.AddDays(gudt項目Data(52).intFlag * -1), "yyyyMMdd"))
 
 
         If System.IO.Directory.Exists(strPath) = False Then Exit Sub        'フォルダーが無ければ削除対象なし
@@ -359,7 +359,7 @@ Module ModOT6103_Main
             ' other text in a matching name makes CInt throw, which ends the loop and leaves the
             ' remaining files in place.
             itemp = CInt(Replace(Replace(Replace(ListItem, strPath, ""), IO.Path.DirectorySeparatorChar & strfile & "_", ""), ".csv", ""))
-            If itemp < strsyoribi Then
+            If itemp < intsyoribi Then
                 '削除処理 
                 System.IO.File.Delete(ListItem)
             End If

@@ -1342,14 +1342,14 @@ exitException:
         Else
 
 
-            Dim charMaxValue As Long
+            Dim lngMaxValue As Long
 
 
             ' The numeric size limit is the largest value with intByte digits. For example, 2
             ' gives 99, 6 gives 999999 and 13 gives 9999999999999. Only the upper bound is tested.
-            charMaxValue = CLng(Math.Pow(10, intByte) - 1)
+            lngMaxValue = CLng(Math.Pow(10, intByte) - 1)
 
-            If Math.Round(CDbl(strData)) > charMaxValue Then
+            If Math.Round(CDbl(strData)) > lngMaxValue Then
                 FncByte_check = False
             Else
 
