@@ -771,7 +771,6 @@ Public Class mFrmOT6103
     Private Function fncCSV_Write_Item() As Boolean
 
         Dim intI As Integer
-        Dim intItem As Integer
         Dim dtrData As DataRow
         Dim strWrite As String
         Dim blnOK As Boolean
@@ -1389,21 +1388,12 @@ exitException:
     ''' False when no file is found, when a file cannot be opened, or when all files are empty.
     ''' </summary>
     Private Function FncFile_Marge() As Boolean
-        Dim strDirectory As String
-
         Dim strData As String
         Dim fs As StreamReader
         Dim fs1 As FileStream
         Dim intI As Integer
         Dim intFileNo As Integer
         Dim intLINE As Integer
-
-        Dim strTextFile As String
-        Dim strWriteFile As String
-        Dim strMsg1 As String
-        Dim strMsg2 As String
-        Dim strMsg3 As String
-        Dim ErrMsg As String
 
         FncFile_Marge = True
         ' The array is always one slot longer than the file count. gintFileCo holds the real
